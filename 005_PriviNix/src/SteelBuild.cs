@@ -807,10 +807,10 @@ namespace PriviNix
         }
 
         //
-        // Else it's relative to the script's directory.
+        // Else it's relative to the script's directory, unless it is rooted.
         else
         {
-          fullName = m_pathName + @"\" + token;
+          fullName = Path.Combine(m_pathName, token);
         }
 
         fullName = fullName.Replace('/', '\\');

@@ -1,0 +1,4 @@
+class Broken
+  def missing_end
+    puts 'no end here'
+

@@ -1,0 +1,2 @@
+require_relative 'greeting'
+puts Greeting.new('Rails').text
