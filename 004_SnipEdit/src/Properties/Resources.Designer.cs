@@ -1,0 +1,36 @@
+namespace SnipEdit.Properties {
+    /// <summary>
+    ///   A strongly-typed resource class, for looking up localized strings, etc.
+    /// </summary>
+    [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0")]
+    [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
+    [global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
+    internal class Resources {
+        
+        private static global::System.Resources.ResourceManager resourceMan;
+        
+        internal Resources() {
+        }
+        
+        internal static global::System.Resources.ResourceManager ResourceManager {
+            get {
+                if (object.ReferenceEquals(resourceMan, null)) {
+                    resourceMan = new global::System.Resources.ResourceManager("SnipEdit.Properties.Resources", typeof(Resources).Assembly);
+                }
+                return resourceMan;
+            }
+        }
+        
+        internal static global::System.Drawing.Bitmap Edit_RedoHS {
+            get {
+                return ((global::System.Drawing.Bitmap)(ResourceManager.GetObject("Edit_RedoHS")));
+            }
+        }
+        
+        internal static global::System.Drawing.Bitmap Edit_UndoHS1 {
+            get {
+                return ((global::System.Drawing.Bitmap)(ResourceManager.GetObject("Edit_UndoHS1")));
+            }
+        }
+    }
+}
