@@ -94,7 +94,7 @@ Public Module Steel
         Dim outputWinPane As EnvDTE.OutputWindowPane
         win = DTE.Windows.Item("{07CD18B4-3BA1-11D2-890A-0060083196C6}")
         sol = win.Object
-        proj = sol.GetItem("Macros\RubyInSteelMacros")
+        proj = sol.GetItem("Macros\MyMacros")
         outputWinPane = GetOutputWindowPane("List Ruby In Steel Macros", True)
         outputWinPane.Clear()
         For Each mac In proj.UIHierarchyItems
