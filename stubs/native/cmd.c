@@ -70,6 +70,10 @@ int main(int argc, char **argv)
         execl("/bin/sh", "sh", "-c", script, (char *)NULL);
         _exit(127);
     }
+    /* the command holds the standard handles now; a reader sees their end when the command closes them */
+    close(0);
+    close(1);
+    close(2);
     int status = 0;
     if (pid < 0 || waitpid(pid, &status, 0) < 0) return 1;
     return WIFEXITED(status) ? WEXITSTATUS(status) : 128 + WTERMSIG(status);
