@@ -58,11 +58,15 @@ namespace PriviNix.Tests
             return 0;
         }
 
-        /// <summary>Clicks the named button of the next dialog this thread shows, and records its text.</summary>
+        static Timer pending;
+
+        /// <summary>Clicks the named button of the next dialog this thread shows, and records its text.
+        /// A later call takes over from an earlier one that saw no dialog.</summary>
         public static string[] AnswerNextDialog(string button)
         {
             string[] seen = new string[1];
-            Timer timer = new Timer { Interval = 200 };
+            if (pending != null) pending.Stop();
+            Timer timer = pending = new Timer { Interval = 200 };
             timer.Tick += (s, e) =>
             {
                 foreach (Form form in Application.OpenForms.Cast<Form>().ToArray())
