@@ -187,7 +187,7 @@ Public Class MacroTests
         dte.LoadMacroProject("MyMacros", GetType(_ApplicationObjects).Assembly)
         Open("a.rb", "")
         Steel.ListMacros()
-        Dim listed As String = Pane("List Ruby In Steel Macros")
+        Dim listed As String = dte.OutputWindow.Panes.Panes.Single().Text.Replace(vbCrLf, vbLf)
         Assert.Contains("   ActivateMatchingView" & vbLf, listed)
         Assert.Contains("   ListProjectWithFilesTypes" & vbLf, listed)
         Assert.DoesNotContain("MoveToMethod", listed)
