@@ -948,8 +948,8 @@ namespace PriviNix
     {
       try
       {
-        // Only CRLF separates lines. Output with bare LF is handled as one line.
-        String[] toks = errors.Split(new String[] { "\r\n" }, StringSplitOptions.RemoveEmptyEntries);
+        // CRLF or a bare LF separates lines.
+        String[] toks = errors.Split(new String[] { "\r\n", "\n" }, StringSplitOptions.RemoveEmptyEntries);
 
         foreach (String err in toks)
         {

@@ -64,6 +64,13 @@ namespace PriviNix.SteelBuild.Tests
             Assert.Equal(Ide(Path.Combine(project, "app/bad.rb")), error.File);
             Assert.Equal(2, error.LineNumber);
             Assert.StartsWith("syntax error", error.Message);
+
+            // Ruby separates its errors with bare LF: each one is logged at its own line.
+            engine.Errors.Clear();
+            SteelRubyBuild twoErrors = new SteelRubyBuild { BuildEngine = engine, ProjectDirectory = project,
+                RubyFile = Item("app/two_errors.rb", "class A\n  def one\n    x = (1 +\n  end\n\n  def two\n    y = [1, 2\n  end\nend\n") };
+            Assert.False(twoErrors.Execute());
+            Assert.Equal(new[] { 4, 8 }, engine.Errors.Select(e => e.LineNumber));
         }
 
         [Fact]
