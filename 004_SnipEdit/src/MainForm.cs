@@ -477,8 +477,8 @@ namespace SnipEdit
 					if (recentfileMenuItem.DropDownItems.Count > 1)
 					{
 						MoveItemToTopOfRecFileMenu(recentfileMenuItem.DropDownItems[fnPos]);
-						return;
 					}
+					return;
 				}
                 else
                 {
@@ -561,6 +561,7 @@ namespace SnipEdit
 		{
 			if (NeedToSave()) SaveSnippet(CurrentFileName);
 			ClearCtrls(this);
+			Namespaces = new String[] {};
 			authorTB.Text = SnippetAuthor;
 			CurrentFileName = "";
 			filenameLbl.Text = "";

@@ -112,6 +112,11 @@ namespace SnipEdit.Tests
             Assert.Contains("<Default>a&lt;b</Default>", xml);
             Assert.Contains("Kind=\"method body\"", xml);
 
+            // File > New drops the namespaces: the next snippet saves no Imports.
+            Call(form, "NewmenuItem_Click", null, EventArgs.Empty);
+            Assert.True((bool)Call(form, "SaveSnippet", Path.Combine(folder, "new.snippet")));
+            Assert.DoesNotContain("<Imports>", File.ReadAllText(Path.Combine(folder, "new.snippet")));
+
             MainForm loaded = new MainForm();
             Call(loaded, "LoadSnippet", file);
             Assert.Equal(new object[] { "Loop <each>", "Ann & Bob", "Walks a list", "each", true, true, "vb", "method body" },
@@ -189,6 +194,8 @@ namespace SnipEdit.Tests
             Assert.False(closing.Cancel);
             Assert.Contains("<Title>changed</Title>", File.ReadAllText(file));
             Assert.Equal("mark.snippet", Get<Label>(form, "filenameLbl").Text);
+            // Saved twice, the file is listed once in Recent Files.
+            Assert.Single(Get<ToolStripMenuItem>(form, "recentfileMenuItem").DropDownItems.Cast<ToolStripItem>(), i => i.Text == file);
         }
     }
 }
