@@ -5,10 +5,10 @@ Public Module RailsModule
         ' this will try to load the \app\views\home\index.rhtml view.
 
         Dim viewname As String = GetMethodNameOnCurrentLine()
-        ' The controller name is the part of the active file name before the first underscore, so
-        ' "home_controller.rb" gives "home". A name with no underscore is used whole, extension
-        ' included.
-        Dim controllername As String = _ApplicationObjects.DTE.ActiveDocument.Name.Split("_")(0)
+        ' The controller name is the part of the active file name before the last underscore, so
+        ' "home_controller.rb" gives "home" and "user_accounts_controller.rb" gives
+        ' "user_accounts". A name with no underscore is used whole, extension included.
+        Dim controllername As String = Text.RegularExpressions.Regex.Replace(_ApplicationObjects.DTE.ActiveDocument.Name, "_[^_]*$", "")
         ' This builds a relative fragment such as "\views\home\index.rhtml". When the caret is not
         ' on a "def" line the view name is empty, which gives "\views\home\.rhtml".
         Dim viewfilename As String = "\views\" & controllername & "\" & viewname & ".rhtml"
@@ -24,7 +24,7 @@ Public Module RailsModule
         ' A view's controller comes from the name of the folder holding the view, not from the
         ' file name.
         Dim foldername As String = New IO.DirectoryInfo(_ApplicationObjects.DTE.ActiveDocument.Path).Name
-        Dim filebase As String = activeDoc.Split("_")(0)
+        Dim filebase As String = activeDoc
         Dim methodname As String = IO.Path.GetFileNameWithoutExtension(filebase)
         Dim filename As String = "\controllers\" & foldername & "_controller.rb"
         ' The controller must be activated first, because MoveToMethod searches whatever document

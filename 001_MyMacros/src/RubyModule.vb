@@ -116,7 +116,7 @@ Public Module RubyModule
         For i = 1 To LastLine()
             objLine = objPoint.GetLines(i, i + 1)
             objMethodName = GetMethodName(objLine)
-            If (objMethodName = searchname) Then
+            If (objMethodName <> "" And objMethodName = searchname) Then
                 objTextDoc.Selection.MoveToPoint(objPoint)
                 ' The found line is scrolled to the top of the pane.
                 objTextDoc.Selection.ActivePoint.TryToShow(EnvDTE.vsPaneShowHow.vsPaneShowTop)

@@ -87,6 +87,15 @@ Public Class MacroTests
         RailsModule.ActivateMatchingController()
         Assert.Equal("home_controller.rb", dte.ActiveDocument.Name)
         Assert.Equal("4:1", Caret())
+
+        Open("app/views/user_accounts/show_all.rhtml", "<p>all</p>")
+        Open("app/controllers/user_accounts_controller.rb", "class UserAccountsController" & vbLf & "  def index" & vbLf & "  end" & vbLf & "  def show_all" & vbLf & "  end" & vbLf & "end", "4:3")
+        dte.OpenProject(folder)
+        RailsModule.ActivateMatchingView()
+        Assert.Equal("show_all.rhtml", dte.ActiveDocument.Name)
+        RailsModule.ActivateMatchingController()
+        Assert.Equal("user_accounts_controller.rb", dte.ActiveDocument.Name)
+        Assert.Equal("4:1", Caret())
     End Sub
 
     <Theory>
