@@ -202,6 +202,7 @@ namespace PriviNix
       this.PasswordTextBox.Name = "PasswordTextBox";
       this.PasswordTextBox.Size = new System.Drawing.Size(191, 20);
       this.PasswordTextBox.TabIndex = 9;
+      this.PasswordTextBox.UseSystemPasswordChar = true;
       this.toolTip1.SetToolTip(this.PasswordTextBox, "Password for database access");
       // 
       // label3
@@ -431,11 +432,11 @@ namespace PriviNix
 
     private void OKButton_Click(object sender, System.EventArgs e)
     {
-      // Values are trimmed, so whitespace-only input counts as empty below. The password may be
-      // empty.
+      // Values other than the password are trimmed, so whitespace-only input counts as empty
+      // below. The password may be empty.
       m_databaseName = DatabaseNameTextBox.Text.Trim();
       m_host = HostTextBox.Text.Trim();
-      m_password = PasswordTextBox.Text.Trim();
+      m_password = PasswordTextBox.Text;
       m_userName = UserNameTextBox.Text.Trim();
 
       m_production = ProductionCheckBox.Checked;
@@ -489,7 +490,7 @@ namespace PriviNix
       // Refreshes the fields before this form is handed to the wizard's connection check. The
       // database name and environment choices are not re-read here.
       m_host = HostTextBox.Text.Trim();
-      m_password = PasswordTextBox.Text.Trim();
+      m_password = PasswordTextBox.Text;
       m_userName = UserNameTextBox.Text.Trim();
       // The wait cursor stays on until both the check and its message box have finished.
       Cursor.Current = Cursors.WaitCursor;

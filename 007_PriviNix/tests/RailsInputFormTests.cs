@@ -71,6 +71,7 @@ namespace PriviNix.Wizard.Tests
             string message;
             Assert.Equal(DialogResult.OK, ClickOK(form, out message));
             Assert.Null(message);
+            Assert.True(Field<TextBox>(form, "PasswordTextBox").UseSystemPasswordChar);
             Assert.Equal(new object[] { "mysql", "shop", "rails", "pw", "localhost", true, true, false },
                 new object[] { form.Database, form.DatabaseName, form.UserName, form.Password, form.Host, form.Development, form.Test, form.Production });
         }
