@@ -293,11 +293,11 @@ namespace SnipEdit
 			string Kind = "";
 
 			// Offers to save the current snippet before it is replaced. Only a "Yes" answer saves;
-			// "No" discards the edits.
-			if (NeedToSave()) SaveSnippet(CurrentFileName);
+			// "No" discards the edits. A failed save keeps the snippet and loads nothing.
+			if (NeedToSave() && !SaveSnippet(CurrentFileName)) return;
 
 			try { xDoc.Load(fileName); }
-			catch (XmlException ex)
+			catch (Exception ex)
 			{
 				r = false;
 				System.Windows.Forms.MessageBox.Show("File load error: " + ex.Message);
@@ -335,7 +335,7 @@ namespace SnipEdit
 					if (imports.Count > 0)
 					{
 						XmlNode NSList = imports[0];
-						XmlNodeList NSChildren = NSList.ChildNodes;
+						XmlNodeList NSChildren = NSList.SelectNodes("*");
 						foreach (XmlElement ele in NSChildren)
 						{
 							Namespaces.Insert(Namespaces.Count, ele.InnerText);
@@ -347,7 +347,7 @@ namespace SnipEdit
 					if (declarations.Count > 0)
 					{
 						XmlNode Literals = declarations[0];
-						XmlNodeList LiteralList = Literals.ChildNodes;
+						XmlNodeList LiteralList = Literals.SelectNodes("*");
 						foreach (XmlElement litele in LiteralList)
 						{
 							string decType = litele.Name;
@@ -559,7 +559,7 @@ namespace SnipEdit
     
 		private void NewmenuItem_Click(object sender, EventArgs e)
 		{
-			if (NeedToSave()) SaveSnippet(CurrentFileName);
+			if (NeedToSave() && !SaveSnippet(CurrentFileName)) return;
 			ClearCtrls(this);
 			Namespaces = new String[] {};
 			authorTB.Text = SnippetAuthor;

@@ -196,6 +196,18 @@ namespace SnipEdit.Tests
             Assert.Equal("mark.snippet", Get<Label>(form, "filenameLbl").Text);
             // Saved twice, the file is listed once in Recent Files.
             Assert.Single(Get<ToolStripMenuItem>(form, "recentfileMenuItem").DropDownItems.Cast<ToolStripItem>(), i => i.Text == file);
+
+            // A new snippet has no file name, so saving it fails: neither Open nor New may drop it.
+            Call(form, "NewmenuItem_Click", null, EventArgs.Empty);
+            Get<TextBox>(form, "titleTB").Text = "draft";
+            box = TestHost.AnswerNextDialog("Yes", "OK");
+            Call(form, "LoadSnippet", file);
+            Assert.Equal(": You must enter a file name!", box[1]);
+            Assert.Equal("draft", Get<TextBox>(form, "titleTB").Text);
+            box = TestHost.AnswerNextDialog("Yes", "OK");
+            Call(form, "NewmenuItem_Click", null, EventArgs.Empty);
+            Assert.Equal(": You must enter a file name!", box[1]);
+            Assert.Equal("draft", Get<TextBox>(form, "titleTB").Text);
         }
     }
 }

@@ -60,22 +60,24 @@ namespace PriviNix.Tests
 
         static Timer pending;
 
-        /// <summary>Clicks the named button of the next dialog this thread shows, and records its text.
-        /// A later call takes over from an earlier one that saw no dialog.</summary>
-        public static string[] AnswerNextDialog(string button)
+        /// <summary>Clicks the named button of the next dialog this thread shows, and records its text;
+        /// with several names, one dialog after another. A later call takes over from an earlier one
+        /// that saw no dialog.</summary>
+        public static string[] AnswerNextDialog(params string[] buttons)
         {
-            string[] seen = new string[1];
+            string[] seen = new string[buttons.Length];
+            int next = 0;
             if (pending != null) pending.Stop();
             Timer timer = pending = new Timer { Interval = 200 };
             timer.Tick += (s, e) =>
             {
                 foreach (Form form in Application.OpenForms.Cast<Form>().ToArray())
                 {
-                    Button b = Find(form, button);
+                    Button b = Find(form, buttons[next]);
                     if (b == null) continue;
-                    timer.Stop();
                     var message = form.GetType().GetField("msgbox_text", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
-                    seen[0] = form.Text + ": " + (message != null ? message.GetValue(form) : string.Join(" ", AllText(form)));
+                    seen[next] = form.Text + ": " + (message != null ? message.GetValue(form) : string.Join(" ", AllText(form)));
+                    if (++next == buttons.Length) timer.Stop();
                     b.PerformClick();
                     return;
                 }
