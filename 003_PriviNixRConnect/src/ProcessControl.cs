@@ -38,7 +38,7 @@ namespace PriviNix.RConnect
 			public int dwSize;
 			public int cntUsage;
 			public int th32ProcessID;
-			public int th32DefaultHeapID;
+			public IntPtr th32DefaultHeapID;
 			public int th32ModuleID;
 			public int cntThreads;
 			public int th32ParentProcessID;

@@ -111,7 +111,7 @@ namespace PriviNix.RConnect.Tests
             int shell = TestHost.ChildOf(System.Diagnostics.Process.GetCurrentProcess().Id);
             int interpreter = TestHost.ChildOf(shell);
             ruby.Stop();
-            for (int i = 0; i < 50 && ruby.IsAlive; i++) System.Threading.Thread.Sleep(100);
+            for (int i = 0; i < 50 && (ruby.IsAlive || TestHost.IsRunning(interpreter)); i++) System.Threading.Thread.Sleep(100);
             Assert.False(ruby.IsAlive);
             Assert.Equal(RCSTATUS.STOPPED, ruby.Status);
             Assert.False(TestHost.IsRunning(shell));

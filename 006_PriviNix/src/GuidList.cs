@@ -155,12 +155,8 @@ namespace PriviNix
         public static Guid guidConsoleTextMarkerService = new Guid("60C58700-E99E-4e16-8511-9A079B06DF76");
         public static Guid guidConsoleMarker = new Guid("132A6E40-3172-40f2-A338-744974DDA89F");
 
-        /// <summary>
-        /// The all-locals and arguments filters hold the same value, so nothing that keys on these
-        /// Guids can tell them apart.
-        /// </summary>
-        public static Guid guidFilterAllLocals = new Guid("223ae797-bd09-4f28-8241-2763bdc5f713");
-        public static Guid guidFilterArgs = new Guid("223ae797-bd09-4f28-8241-2763bdc5f713");
+        public static Guid guidFilterAllLocals = new Guid("196db21f-5f22-45a9-b5a3-32cddb30db06");
+        public static Guid guidFilterArgs = new Guid("804bccea-0475-4ae7-8a46-1862688ab863");
         public static Guid guidFilterLocals = new Guid("e74721bb-10c0-40f5-807f-920d37f95419");
 
         //  Debugger event interface ids

@@ -81,12 +81,10 @@ namespace PriviNix
 					{
 						pdb = new PDB();
   
-						if (pe32.szExeFile == "ruby.exe" || pe32.szExeFile == "cmd.exe" || pe32.szExeFile == "java.exe" )
-		                {
-             				pdb.parentID = pe32.th32ParentProcessID;
-             				pdb.processID = pe32.th32ProcessID;
-        					processList.Add( pdb );
-        	    		}
+						// Every process is recorded, so the tree is followed through a child of any name
+						pdb.parentID = pe32.th32ParentProcessID;
+						pdb.processID = pe32.th32ProcessID;
+						processList.Add( pdb );
 	            	}
     	        	while( Process32Next(hSnapshot, ref pe32) == 1 );
 
@@ -159,7 +157,7 @@ namespace PriviNix
            public int dwSize;
            public int cntUsage;
            public int th32ProcessID;
-           public int th32DefaultHeapID;
+           public IntPtr th32DefaultHeapID;
            public int th32ModuleID;
            public int cntThreads;
            public int th32ParentProcessID;

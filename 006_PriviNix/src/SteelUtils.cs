@@ -24,7 +24,7 @@ namespace PriviNix
         {
         }
 
-        public void CopyEnumElement(T dest, T src)
+        public void CopyEnumElement(ref T dest, T src)
         {
             dest = src;
         }
@@ -84,7 +84,7 @@ namespace PriviNix
                 pceltFetched = 0;
                 return unchecked((int)0x80004005); // E_FAIL
             }
-            return 0;
+            return (pceltFetched < celt) ? 1 : 0; // S_FALSE when fewer than celt were left
         }
 
         public int Reset()

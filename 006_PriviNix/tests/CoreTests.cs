@@ -25,7 +25,7 @@ namespace PriviNix.Tests
             Assert.Equal(0, list.Next(2, buffer, ref fetched));
             Assert.Equal(2u, fetched);
             Assert.Equal(new[] { "a", "b" }, new[] { buffer[0], buffer[1] });
-            Assert.Equal(0, list.Next(5, buffer, ref fetched));
+            Assert.Equal(1, list.Next(5, buffer, ref fetched));
             Assert.Equal(1u, fetched);
             Assert.Equal("c", buffer[0]);
         }
@@ -120,14 +120,20 @@ namespace PriviNix.Tests
         [Fact]
         public void KillTreeEndsTheShellAndItsRuby()
         {
-            Process cmd = Process.Start(new ProcessStartInfo(Environment.GetEnvironmentVariable("comspec"), "/C \"" + Ruby() + " -e 'sleep 30'\"") { UseShellExecute = false });
+            Process cmd = Process.Start(new ProcessStartInfo(Environment.GetEnvironmentVariable("comspec"), "/C \"" + Ruby() + " -e 'system(%q(sleep 30))'\"") { UseShellExecute = false });
             int ruby = TestHost.ChildOf(cmd.Id);
             Assert.NotEqual(0, ruby);
             Assert.True(TestHost.IsRunning(ruby));
+            // The tree goes on through a child of another name, which is killed after OK.
+            int sleep = TestHost.ChildOf(ruby);
+            Assert.NotEqual(0, sleep);
+            string[] box = TestHost.AnswerNextDialog("OK");
             ProcessControl.KillTree(cmd.Id);
+            Assert.Equal("Steel: About to kill sleep", box[0]);
             Assert.True(cmd.WaitForExit(5000));
-            for (int i = 0; i < 50 && TestHost.IsRunning(ruby); i++) System.Threading.Thread.Sleep(100);
+            for (int i = 0; i < 50 && (TestHost.IsRunning(ruby) || TestHost.IsRunning(sleep)); i++) System.Threading.Thread.Sleep(100);
             Assert.False(TestHost.IsRunning(ruby));
+            Assert.False(TestHost.IsRunning(sleep));
         }
 
         [Fact]

@@ -32,8 +32,9 @@ typedef struct {
 } STARTUPINFO;
 typedef struct { intptr_t hProcess, hThread; int32_t dwProcessId, dwThreadId; } PROCESS_INFORMATION;
 typedef struct {
-    int32_t dwSize, cntUsage, th32ProcessID, th32DefaultHeapID, th32ModuleID, cntThreads,
-            th32ParentProcessID, pcPriClassBase, dwFlags;
+    int32_t dwSize, cntUsage, th32ProcessID;
+    uintptr_t th32DefaultHeapID;
+    int32_t th32ModuleID, cntThreads, th32ParentProcessID, pcPriClassBase, dwFlags;
     char szExeFile[260];
 } PROCESSENTRY32;
 
@@ -223,6 +224,7 @@ static int next_entry(intptr_t h, PROCESSENTRY32 *pe, int restart)
     int slot = (int)(h & 0xff);
     SNAPSHOT *snap = (slot < 64) ? snapshots[slot] : NULL;
     if (!snap) { last_error = 6; return 0; }   /* ERROR_INVALID_HANDLE */
+    if (pe->dwSize != sizeof *pe) { last_error = 24; return 0; }   /* ERROR_BAD_LENGTH */
     if (restart) snap->next = 0;
     if (snap->next >= snap->count) { last_error = 18; return 0; }   /* ERROR_NO_MORE_FILES */
     *pe = snap->entries[snap->next++];
