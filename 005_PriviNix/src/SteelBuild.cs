@@ -102,9 +102,10 @@ namespace PriviNix
         String strLink = value[0].GetMetadata("Link");
         if (!String.IsNullOrEmpty(strLink))
         {
-          // A linked item takes its name from the Link metadata instead of the real file name. The
-          // path is rebuilt as the item's directory plus the link.
-          rubyFile = Path.GetDirectoryName(rubyFile) + @"\" + strLink;
+          // A linked item is checked at its real path, and takes its name in the project, which
+          // places its marker, from the Link metadata.
+          identity = strLink;
+          relativePath = Path.GetDirectoryName(strLink);
         }
       }
     }
@@ -201,9 +202,9 @@ namespace PriviNix
         }
 
         process.Start();
-        // Standard output is read to its end before waiting, so a full pipe cannot block the child
-        // while this task waits on it.
-        processOutput = process.StandardOutput.ReadToEnd();
+        // Standard output is read while waiting, so a full pipe cannot block the child and a child
+        // that never ends cannot keep this task from its timeout.
+        System.Threading.Tasks.Task<String> outputRead = process.StandardOutput.ReadToEndAsync();
         // Takes the timeout in milliseconds. The default of 60 gives 60000.
         if (!process.WaitForExit(timeoutValue * 1000))
         {
@@ -211,6 +212,7 @@ namespace PriviNix
           tlh.LogMessage(MessageImportance.High, "Ruby process timed out");
           throw new Exception("Ruby process timed out");
         }        
+        processOutput = outputRead.Result;
         // Standard error is read only after exit. Because 2>&1 merges Ruby's errors into standard
         // output, this is normally empty.
         processError = process.StandardError.ReadToEnd();
@@ -374,13 +376,14 @@ namespace PriviNix
         }
 
         process.Start();
-        processOutput = process.StandardOutput.ReadToEnd();
+        System.Threading.Tasks.Task<String> outputRead = process.StandardOutput.ReadToEndAsync();
         if (!process.WaitForExit(timeoutValue * 1000))
         {
           process.Kill();
           tlh.LogMessage(MessageImportance.High, "ERB process timed out");
           throw new Exception("ERB process timed out");
         }
+        processOutput = outputRead.Result;
 
         String syntaxCheckDir = projectDirectory + "\\SyntaxCheck\\";
         DirectoryInfo myDir = new DirectoryInfo(syntaxCheckDir);
@@ -664,13 +667,16 @@ namespace PriviNix
         process.StartInfo.Arguments = procArgs.ToString();
 
         process.Start();
-        processOutput = process.StandardOutput.ReadToEnd();
+        // The script gets an empty standard input, so one that reads it does not wait forever.
+        process.StandardInput.Close();
+        System.Threading.Tasks.Task<String> outputRead = process.StandardOutput.ReadToEndAsync();
         if (!process.WaitForExit(timeoutValue * 1000))
         {
           process.Kill();
           tlh.LogMessage(MessageImportance.High, "Ruby process timed out");
           throw new Exception("Ruby process timed out");
         }
+        processOutput = outputRead.Result;
 
         processError = process.StandardError.ReadToEnd();
 
@@ -785,7 +791,7 @@ namespace PriviNix
         {
           // "C:/x.rb:3: msg" splits at every colon into "C", "/x.rb", "3", "msg". A one-letter
           // token is taken as a drive letter and joined back to the next token, giving "C:/x.rb".
-          fullName = token + ":" + m_errorTokens.Pop();
+          fullName = token = token + ":" + m_errorTokens.Pop();
         }
 
         //
@@ -793,9 +799,8 @@ namespace PriviNix
         // (i.e., __FILE__ returns '-' when executing a script via -e) 
         else if (token == "-")
         {
-          // "-" stands for the checked file. Only its bare name is used, so File.Exists below
-          // looks in the working directory.
-          fullName = m_fileName;
+          // "-" stands for the checked file, by its full name.
+          fullName = m_fullName;
         }
 
         else if (token.StartsWith("."))
@@ -817,13 +822,14 @@ namespace PriviNix
         // File name is in c:\\foo\\bar.rb format
 
 
-        line = Convert.ToInt32(m_errorTokens.Pop());
+        // A token that is no number gives line 0, so the tokens are not taken as an error.
+        String lineToken = m_errorTokens.Pop();
+        Int32.TryParse(lineToken, out line);
 
         // If there are more tokens than this then this may have been a warning
         TaskErrorCategory e;
         String temp = m_errorTokens.Pop();
-        // Only the exact token "warning" gives a warning category. ParseRubyErrors still logs
-        // every task through LogError.
+        // Only the exact token "warning" gives a warning category.
         if (temp == "warning")
           e = TaskErrorCategory.Warning;
         else
@@ -860,11 +866,12 @@ namespace PriviNix
         }
         else
         {
-          // Tokens go back in reverse order so that an outer call, or a later call, sees them in
-          // their original order. The joined drive path goes back as a single token.
+          // Tokens go back as they were read, in reverse order, so that an outer call, or a later
+          // call, sees them in their original order. The joined drive path goes back as a single
+          // token.
           m_errorTokens.Push(temp);
-          m_errorTokens.Push(line.ToString());
-          m_errorTokens.Push(fullName);
+          m_errorTokens.Push(lineToken);
+          m_errorTokens.Push(token);
         }
       }
       return ret;
@@ -874,7 +881,7 @@ namespace PriviNix
     {
       String[] toks;
       System.Text.RegularExpressions.Regex regex =
-        new System.Text.RegularExpressions.Regex(@"^line (\d+) column (\d+) - (.*)?:(.*)");
+        new System.Text.RegularExpressions.Regex(@"^line (\d+) column (\d+) - (.*?):(.*)");
       System.Text.RegularExpressions.Match match;
       bool errorFound = false;
 
@@ -889,7 +896,7 @@ namespace PriviNix
         foreach (String err in toks)
         {
           match = regex.Match(err);
-          if (match.Groups.Count == 5)
+          if (match.Success)
           {
             if (match.Groups[3].Value == "Warning")
             {
@@ -931,6 +938,7 @@ namespace PriviNix
                 Convert.ToInt32(match.Groups[2].Value),
                 Convert.ToInt32(match.Groups[1].Value),
                 Convert.ToInt32(match.Groups[2].Value),
+                MessageImportance.Normal,
                 match.Groups[4].Value
               );
             }
@@ -939,6 +947,8 @@ namespace PriviNix
       }
       catch (Exception)
       {
+        // Lines left unexamined may hold errors, so the check does not pass.
+        errorFound = true;
       }
 
       return errorFound;
@@ -958,9 +968,11 @@ namespace PriviNix
           {
             foreach (ErrorTask e in stkErrorTask)
             {
-              // The stack yields the last-built task first, and every task is logged as an error
-              // whatever its category.
-              m_tlh.LogError(null, null, null, e.Document, e.Line + 1, 0, e.Line + 1, 0, e.Text);
+              // The stack yields the last-built task first. Each task is logged by its category.
+              if (e.ErrorCategory == TaskErrorCategory.Warning)
+                m_tlh.LogWarning(null, null, null, e.Document, e.Line + 1, 0, e.Line + 1, 0, e.Text);
+              else
+                m_tlh.LogError(null, null, null, e.Document, e.Line + 1, 0, e.Line + 1, 0, e.Text);
             }
           }
         }

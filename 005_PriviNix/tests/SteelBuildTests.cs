@@ -71,6 +71,22 @@ namespace PriviNix.SteelBuild.Tests
                 RubyFile = Item("app/two_errors.rb", "class A\n  def one\n    x = (1 +\n  end\n\n  def two\n    y = [1, 2\n  end\nend\n") };
             Assert.False(twoErrors.Execute());
             Assert.Equal(new[] { 4, 8 }, engine.Errors.Select(e => e.LineNumber));
+
+            // A warning is logged as a warning, and the file still passes.
+            engine.Errors.Clear();
+            SteelRubyBuild warned = new SteelRubyBuild { BuildEngine = engine, ProjectDirectory = project, RubyInterpreterFlags = "-w",
+                RubyFile = Item("app/warned.rb", "def x\n  y = 1\nend\n") };
+            Assert.True(warned.Execute());
+            Assert.Empty(engine.Errors);
+            Assert.Equal(2, Assert.Single(engine.Warnings).LineNumber);
+
+            // A linked item is checked at its real path; its marker goes where its link names it.
+            string shared = Path.Combine(project, "../" + Path.GetFileName(project) + "-shared.rb");
+            File.WriteAllText(shared, "puts 1\n");
+            TaskItem linked = new TaskItem(shared);
+            linked.SetMetadata("Link", "lib/util.rb");
+            Assert.True(new SteelRubyBuild { BuildEngine = engine, ProjectDirectory = project, RubyFile = new ITaskItem[] { linked } }.Execute());
+            Assert.True(File.Exists(Path.Combine(project, "SyntaxCheck/lib/util.rb")));
         }
 
         [Fact]
@@ -118,6 +134,12 @@ namespace PriviNix.SteelBuild.Tests
             Assert.True(main.Execute());
             Assert.Contains("ran 42", engine.Log);
 
+            // The script's standard input is empty, so reading it ends at once.
+            IronRubyBuild reading = new IronRubyBuild { BuildEngine = engine, ProjectDirectory = project, SourceFiles = new string[0], OutputAssembly = "main", RubyTimeout = "5",
+                RubyFile = Item("app/reading.rb", "puts 'read ' + $stdin.read.size.to_s\n") };
+            Assert.True(reading.Execute());
+            Assert.Contains("read 0", engine.Log);
+
             IronRubyBuild failing = new IronRubyBuild { BuildEngine = engine, ProjectDirectory = project, SourceFiles = new string[0], OutputAssembly = "main",
                 RubyFile = Item("app/fail.rb", "exit 3\n") };
             Assert.False(failing.Execute());
@@ -129,6 +151,16 @@ namespace PriviNix.SteelBuild.Tests
             IronRubyBuild slow = new IronRubyBuild { BuildEngine = engine, ProjectDirectory = project, SourceFiles = new string[0], OutputAssembly = "main", RubyTimeout = "1",
                 RubyFile = Item("app/slow.rb", "$stdout.reopen('/dev/null')\n$stderr.reopen('/dev/null')\nsleep 4\n") };
             Assert.False(slow.Execute());
+            Assert.Contains("Ruby process timed out", engine.Log);
+
+            // A syntax check whose Ruby keeps running, with its output open, times out too.
+            engine.Messages.Clear();
+            string hang = Path.Combine(project, "slowruby");
+            File.WriteAllText(hang, "#!/bin/sh\nsleep 4\nexec ruby \"$@\"\n");
+            System.Diagnostics.Process.Start("chmod", "+x " + hang).WaitForExit();
+            SteelRubyBuild hanging = new SteelRubyBuild { BuildEngine = engine, ProjectDirectory = project, RubyTimeout = "1", RubyInterpreter = hang,
+                RubyFile = Item("app/ok.rb", "puts 1\n") };
+            Assert.False(hanging.Execute());
             Assert.Contains("Ruby process timed out", engine.Log);
         }
 
@@ -142,7 +174,7 @@ namespace PriviNix.SteelBuild.Tests
             ErrorParser parser = new ErrorParser(Path.Combine(project, "app/x.rb"), null);
 
             Assert.Equal(Ide(Path.Combine(project, "app/x.rb")), parser.BuildErrorTasks(Path.Combine(project, "app/x.rb") + ":2: syntax error").Peek().Document);
-            Assert.Equal("x.rb", parser.BuildErrorTasks("-:4: undefined method").Peek().Document);
+            Assert.Equal(Ide(Path.Combine(project, "app/x.rb")), parser.BuildErrorTasks("-:4: undefined method").Peek().Document);
             Assert.Equal(Ide(Path.Combine(project, "app/lib/a.rb")), parser.BuildErrorTasks("./lib/a.rb:1: boom").Peek().Document);
             Assert.Equal(Ide(Path.Combine(project, "app/lib/a.rb")), parser.BuildErrorTasks("lib/a.rb:1: boom").Peek().Document);
             Assert.Empty(parser.BuildErrorTasks("C:/x.rb:3: on another drive"));
@@ -153,6 +185,9 @@ namespace PriviNix.SteelBuild.Tests
             Assert.Equal(Microsoft.VisualStudio.Shell.TaskErrorCategory.Warning, warning.ErrorCategory);
             Assert.Equal(4, warning.Line);
             Assert.Equal("syntax error:unexpected:x", parser.BuildErrorTasks("x.rb:3: syntax error: unexpected: x").Peek().Text);
+            // More colons in the message: words are no line number, and a word is no file name.
+            Assert.Equal("syntax error:unexpected:x:y:z", parser.BuildErrorTasks("x.rb:3: syntax error: unexpected: x: y: z").Peek().Text);
+            Assert.Equal("expected:line:4:here", parser.BuildErrorTasks("x.rb:3: expected: line: 4: here").Peek().Text);
         }
 
         [Fact]
@@ -163,6 +198,10 @@ namespace PriviNix.SteelBuild.Tests
             Assert.True(parser.ParseHTMLErrors("line 2 column 1 - Error: <foo> is not recognized!\r\nline 1 column 7 - Warning: missing\r\nline 4 column 2 - Info: fyi\r\nother text\r\n", "/p/v.rhtml"));
             Assert.Equal(new[] { 2, 1 }, new[] { engine.Errors[0].LineNumber, engine.Errors[0].ColumnNumber });
             Assert.Equal(new[] { 1, 7 }, new[] { engine.Warnings[0].LineNumber, engine.Warnings[0].ColumnNumber });
+            Assert.Contains(engine.Messages, m => m.Message == " fyi" && m.LineNumber == 4);
+            // Lines after other text and after an Info line are still checked, and a colon in the message keeps it an Error.
+            Assert.True(parser.ParseHTMLErrors("other text\r\nline 1 column 1 - Info: fyi\r\nline 3 column 5 - Error: <x> attribute \"a:b\" lacks value\r\n", "/p/v.rhtml"));
+            Assert.Equal(new[] { 3, 5 }, new[] { engine.Errors[1].LineNumber, engine.Errors[1].ColumnNumber });
             Assert.False(parser.ParseHTMLErrors("line 1 column 1 - Warning: only this\r\n", "/p/v.rhtml"));
             Assert.False(parser.ParseHTMLErrors(null, "/p/v.rhtml"));
         }
