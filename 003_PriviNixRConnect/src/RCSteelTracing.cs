@@ -128,8 +128,11 @@ namespace PriviNix.RConnect
                 try
                 {
                     TextWriterTraceListener objFileStream = new TextWriterTraceListener(strFileName);
-                    // Removal is by listener name, which AddTraceLog set to the file name.
+                    // Removal is by listener name, which AddTraceLog set to the file name. The
+                    // listener is closed too, which releases its file.
+                    TraceListener listener = Trace.Listeners[strFileName];
                     Trace.Listeners.Remove(strFileName);
+                    if (listener != null) listener.Close();
                 }
                 catch { };
             }

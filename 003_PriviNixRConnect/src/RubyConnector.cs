@@ -22,6 +22,11 @@ namespace PriviNix.RConnect
 	{
 	  if( disposing )
 	  {
+		// A running interpreter is stopped with its component.
+		if (rubyStream.IsAlive)
+		{
+		  Stop();
+		}
 		if (components != null)
 		{
 		  components.Dispose();
@@ -267,6 +272,7 @@ namespace PriviNix.RConnect
 		catch(System.Exception ex)
 		{
 		  System.Windows.Forms.MessageBox.Show("Exception: " + ex.Message);
+		  status = RCSTATUS.FATALERROR;
 		}
 	  }
 	}
@@ -281,11 +287,13 @@ namespace PriviNix.RConnect
 	  status = RCSTATUS.WAITING;
 	  // Frames with STX and 0x05 like SendMessage, but the reply must be read separately with
 	  // ReadRaw and comes back unparsed.
-	  return rubyStream.WriteToRuby('\u0002' + s + '\u0005');	  
+	  status = rubyStream.WriteToRuby('\u0002' + s + '\u0005');
+	  return status;
 	}
 	public RCSTATUS ReadRaw(out string output)
 	{
 	  RCSTATUS readResult = rubyStream.ReadFromRuby( timeOut, out output);
+	  status = readResult;
 	  return readResult;
 
 	}

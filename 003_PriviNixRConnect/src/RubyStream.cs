@@ -43,8 +43,8 @@ namespace PriviNix.RConnect
         private PROCESS_INFORMATION processInformation;
         /// <summary>
         /// Strings waiting to be written to Ruby's stdin. Write(String) appends at the end and
-        /// T0Thread sends from the end backwards, so the newest string is sent first. Created only
-        /// by StartAsync.
+        /// T0Thread sends from the front, so the oldest string is sent first. Created only by
+        /// StartAsync.
         /// </summary>
         private LinkedList<String> outputQueue;
         /// <summary>
@@ -66,6 +66,10 @@ namespace PriviNix.RConnect
         /// arrives. Peek returns this partial text.
         /// </summary>
         private StringBuilder buffer;
+        /// <summary>
+        /// Guards both queues and buffer, which the caller's thread and T0Thread share.
+        /// </summary>
+        private Object queueLock = new Object();
         #endregion
 
         public RubyStream()
@@ -76,15 +80,12 @@ namespace PriviNix.RConnect
         #region Stream implementation
         public override int Read(byte[] buffer, int offset, int count)
         {
-            if (inputQueue.Count > 0)
+            String item = Read();
+            if (item != null)
             {
-                LinkedListNode<String> node = inputQueue.First;
-                String item = node.Value;
-                inputQueue.RemoveFirst();
-                // The item is written into the caller's buffer starting at index count, not
-                // offset. The return value is 1 for one message taken, not a byte count.
-                Encoding.ASCII.GetBytes(item, 0, item.Length, buffer, count);
-                return 1;
+                // The item is written into the caller's buffer starting at offset, and the number
+                // of bytes written is returned.
+                return Encoding.ASCII.GetBytes(item, 0, item.Length, buffer, offset);
             }
             return 0;
         }
@@ -155,7 +156,8 @@ namespace PriviNix.RConnect
         public void Write(String s)
         {
             LinkedListNode<String> node = new LinkedListNode<String>(s);
-            outputQueue.AddLast(node);
+            lock (queueLock)
+                outputQueue.AddLast(node);
         }
 
         /// <summary>
@@ -165,18 +167,22 @@ namespace PriviNix.RConnect
         {
             LinkedListNode<String> node;
             String val=null;
+            lock (queueLock)
+            {
             if (inputQueue.Count > 0)
             {
             node=inputQueue.First;
             val = node.Value;
                 inputQueue.RemoveFirst();
             }
+            }
             return val;
         }
 
         public String Peek()
         {
-            return buffer.ToString();
+            lock (queueLock)
+                return buffer.ToString();
         }
 
         /// <summary>
@@ -471,6 +477,9 @@ namespace PriviNix.RConnect
                                           ref processInformation);
                 if (returnVal == 0)
                     throw new SteelException("CreateProcess failed: {0}, {1}", System.Runtime.InteropServices.Marshal.GetLastWin32Error(), (commandLine == null ? "null" : commandLine));
+                // The child holds its own ends now; the parent's copies of them are closed.
+                CloseHandle(hChildStdinRd);
+                CloseHandle(hChildStdoutWr);
             }
             catch (Exception e)
             {
@@ -505,11 +514,13 @@ namespace PriviNix.RConnect
             int returnVal;
             Byte[] byBuff;
             int j;
+            int start;
             int bytesRead = 0;
 
             try
             {
-                buffer = new StringBuilder(512);
+                lock (queueLock)
+                    buffer = new StringBuilder(512);
                 for (;;)
                 {
                     returnVal = PeekNamedPipe(hChildStdoutRd, null, 0, 0, ref bytesAvail, 0);
@@ -529,34 +540,30 @@ namespace PriviNix.RConnect
                                                                  "T4", "Read", errnum);
                         }
                             
-                        // Only the first 0x05 in a chunk ends a message. Any bytes after it go
-                        // into buffer as the start of the next message, even if they contain
-                        // another 0x05.
+                        // Every 0x05 in a chunk ends a message. The bytes after the last one go
+                        // into buffer as the start of the next message.
+                        start = 0;
                         for (j=0;j<bytesAvail;j++)
                         {
                             if ( byBuff[j] == (Int32)'\x05')
                             {
-                                readBuff = Encoding.ASCII.GetString(byBuff, 0, j+1);
-                                buffer.Append(readBuff);
-                                inputQueue.AddLast(buffer.ToString());
-                                buffer = new StringBuilder(512);
+                                readBuff = Encoding.ASCII.GetString(byBuff, start, j+1-start);
+                                lock (queueLock)
+                                {
+                                    buffer.Append(readBuff);
+                                    inputQueue.AddLast(buffer.ToString());
+                                    buffer = new StringBuilder(512);
+                                }
                                 OnRubyReadComplete(new EventArgs());
-                                break;
+                                start = j+1;
                             }
                         }
-                        // If no terminator is found, j equals bytesAvail and this test fails, so
-                        // the whole chunk is appended. For example, with 10 bytes and 0x05 at
-                        // index 3, bytes 4 through 9 are kept.
-                        if (bytesAvail-j-1 >= 0)
-                        {
-                            readBuff = Encoding.ASCII.GetString(byBuff, j+1, bytesAvail-j-1);
+                        // With no terminator in the chunk, start is 0 and the whole chunk is
+                        // appended. For example, with 10 bytes and 0x05 at index 3, bytes 4
+                        // through 9 are kept.
+                        readBuff = Encoding.ASCII.GetString(byBuff, start, bytesAvail-start);
+                        lock (queueLock)
                             buffer.Append(readBuff);
-                        }
-                        else
-                        {
-                             readBuff = Encoding.ASCII.GetString(byBuff, 0, bytesAvail);
-                             buffer.Append(readBuff);
-                       }
                         continue;
                     }
 
@@ -566,7 +573,8 @@ namespace PriviNix.RConnect
                     if (returnVal != 0x00000102)
                         break;
 
-                    node = outputQueue.Last;
+                    lock (queueLock)
+                        node = outputQueue.First;
                     while (node != null)
                     {
                         byBuff = Encoding.ASCII.GetBytes(node.Value);
@@ -575,8 +583,11 @@ namespace PriviNix.RConnect
                             throw new SteelException("Thread {0} failed; operation {1}; error code {2}",
                                 "T0", "Write", System.Runtime.InteropServices.Marshal.GetLastWin32Error());
 
-                        outputQueue.RemoveLast();
-                        node = outputQueue.Last;
+                        lock (queueLock)
+                        {
+                            outputQueue.RemoveFirst();
+                            node = outputQueue.First;
+                        }
                    }
                 }
                 throw new SteelException("Thread {0} failed; operation {1}; error code {2}",
@@ -599,7 +610,8 @@ namespace PriviNix.RConnect
                             byBuff = new byte[bytesAvail];
                             returnVal = ReadFile(hChildStdoutRd, byBuff, bytesAvail, ref bytesAvail, 0);
                             readBuff = Encoding.ASCII.GetString(byBuff);
-                            inputQueue.AddLast(readBuff);
+                            lock (queueLock)
+                                inputQueue.AddLast(readBuff);
                         }
                     }
                     Close();

@@ -1,6 +1,8 @@
 using System;
+using System.Collections.Generic;
 using System.ComponentModel;
 using System.IO;
+using System.Text;
 using PriviNix.Tests;
 using Xunit;
 
@@ -154,6 +156,49 @@ namespace PriviNix.RConnect.Tests
             string text = File.ReadAllText(log);
             Assert.Contains("traced line", text);
             Assert.DoesNotContain("after removal", text);
+        }
+    }
+
+    /// <summary>RubyStream started as StartAsync starts it; the class is internal, so it is reached by reflection.</summary>
+    public class AsyncStreamTests
+    {
+        [Fact]
+        public void StartAsyncQueuesEveryMessageAndSendsInOrder()
+        {
+            TestHost.Init();
+            string script = Path.Combine(Path.GetTempPath(), "rconnect-async.rb");
+            File.WriteAllText(script, "$stdout.sync = true\n$stdout.write(\"\\x02one\\x05\\x02two\\x05\")\nwhile line = $stdin.gets\n  $stdout.write(\"\\x02#{line.chomp}\\x05\")\nend\n");
+            Type type = typeof(RubyConnector).Assembly.GetType("PriviNix.RConnect.RubyStream");
+            Stream stream = (Stream)Activator.CreateInstance(type, true);
+            type.GetMethod("StartAsync").Invoke(stream, new object[] { script, "", "", "", "", Path.GetTempPath(), "/usr/bin/ruby", "" });
+            type.GetMethod("Write", new[] { typeof(string) }).Invoke(stream, new object[] { "a\n" });
+            type.GetMethod("Write", new[] { typeof(string) }).Invoke(stream, new object[] { "b\n" });
+            try
+            {
+                List<string> messages = new List<string>();
+                for (int i = 0; i < 100 && messages.Count < 3; i++)
+                {
+                    string message = (string)type.GetMethod("Read", Type.EmptyTypes).Invoke(stream, null);
+                    if (message != null) messages.Add(message); else System.Threading.Thread.Sleep(50);
+                }
+                Assert.Equal(new[] { "\u0002one\u0005", "\u0002two\u0005", "\u0002a\u0005" }, messages);
+
+                // The Stream read puts the next message at the offset and gives its length.
+                byte[] buffer = new byte[16];
+                int read = 0;
+                for (int i = 0; i < 100 && read == 0; i++)
+                {
+                    read = stream.Read(buffer, 4, 12);
+                    if (read == 0) System.Threading.Thread.Sleep(50);
+                }
+                Assert.Equal(3, read);
+                Assert.Equal("\u0002b\u0005", Encoding.ASCII.GetString(buffer, 4, 3));
+            }
+            finally
+            {
+                type.GetMethod("Stop").Invoke(stream, null);
+                for (int i = 0; i < 50 && (bool)type.GetProperty("IsAlive").GetValue(stream); i++) System.Threading.Thread.Sleep(100);
+            }
         }
     }
 }

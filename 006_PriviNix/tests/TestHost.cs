@@ -49,7 +49,7 @@ namespace PriviNix.Tests
                     try
                     {
                         string text = File.ReadAllText(dir + "/stat");
-                        if (int.Parse(text.Substring(text.LastIndexOf(')') + 4).Split(' ')[0]) == parent) return pid;
+                        if (int.Parse(text.Substring(text.LastIndexOf(')') + 4).Split(' ')[0]) == parent && IsRunning(pid)) return pid;
                     }
                     catch (IOException) { }
                 }
