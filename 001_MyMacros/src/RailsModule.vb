@@ -24,8 +24,7 @@ Public Module RailsModule
         ' A view's controller comes from the name of the folder holding the view, not from the
         ' file name.
         Dim foldername As String = New IO.DirectoryInfo(_ApplicationObjects.DTE.ActiveDocument.Path).Name
-        Dim filebase As String = activeDoc
-        Dim methodname As String = IO.Path.GetFileNameWithoutExtension(filebase)
+        Dim methodname As String = IO.Path.GetFileNameWithoutExtension(activeDoc)
         Dim filename As String = "\controllers\" & foldername & "_controller.rb"
         ' The controller must be activated first, because MoveToMethod searches whatever document
         ' is active.
