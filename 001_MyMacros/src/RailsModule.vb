@@ -293,20 +293,20 @@ Public Module RailsModule
             Dim startPoint As EnvDTE.EditPoint = selection.TopPoint.CreateEditPoint
             Dim endPoint As EnvDTE.EditPoint = selection.BottomPoint.CreateEditPoint
 
-            rightchars = openTag.Length
-            leftchars = closeTag.Length
+            leftchars = openTag.Length
+            rightchars = closeTag.Length
             ' The selection must begin with exactly openTag and end with exactly closeTag.
             ' Otherwise nothing is removed. Spaces inside the tags stay, so "<% x %>" becomes " x
             ' ".
-            firstchars = startPoint.GetText(rightchars)
-            endPoint.CharLeft(leftchars)
-            lastchars = endPoint.GetText(leftchars)
+            firstchars = startPoint.GetText(leftchars)
+            endPoint.CharLeft(rightchars)
+            lastchars = endPoint.GetText(rightchars)
 
             If openTag = firstchars And closeTag = lastchars Then
                 selection.Collapse()
                 ' The end is deleted before the start, so the start offset is not shifted.
-                endPoint.Delete(leftchars)
-                startPoint.Delete(rightchars)
+                endPoint.Delete(rightchars)
+                startPoint.Delete(leftchars)
             End If
         Finally
             _ApplicationObjects.DTE.UndoContext.Close()

@@ -90,8 +90,8 @@ Public Module RubyModule
         Dim point As EnvDTE.EditPoint = StartOfDocEditPoint()
         Dim line As String
         Dim methodName As String
-        Dim urgentPane As EnvDTE.OutputWindowPane = GetOutputWindowPane("Methods", True)
-        urgentPane.Clear()
+        Dim methodsPane As EnvDTE.OutputWindowPane = GetOutputWindowPane("Methods", True)
+        methodsPane.Clear()
         Dim i As Integer
         For i = 1 To LastLine()
             ' Lines are read by absolute number, so moving the point does not change which line is
@@ -99,7 +99,7 @@ Public Module RubyModule
             line = point.GetLines(i, i + 1)
             methodName = GetMethodName(line)
             If (methodName <> "") Then
-                urgentPane.OutputString(methodName + vbNewLine)
+                methodsPane.OutputString(methodName + vbNewLine)
             End If
             point.LineDown(1)
         Next

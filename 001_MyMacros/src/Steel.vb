@@ -117,11 +117,11 @@ Public Module Steel
     Sub DoListProject(ByVal withFileTypes As Boolean)
         Dim proj As EnvDTE.Project
         Dim outputWinPane As Object
-        Dim c() As Object
-        c = DTE.ActiveSolutionProjects
+        Dim activeProjects() As Object
+        activeProjects = DTE.ActiveSolutionProjects
         ' The array is empty when no project is selected, and only the first selected project is
         ' listed.
-        If c.Length > 0 Then
+        If activeProjects.Length > 0 Then
             proj = DTE.ActiveSolutionProjects(0)
             outputWinPane = GetOutputWindowPane("List Project")
             outputWinPane.Clear()
@@ -144,20 +144,20 @@ Public Module Steel
 
     Sub OutputProjectItem(ByVal projectItem As EnvDTE.ProjectItem, ByVal level As Integer, ByVal outputWinPane As Object, ByVal withFileTypes As Boolean)
         Dim i As Integer
-        Dim temp As Object
+        Dim fileName As Object
         i = 0
-        temp = ""
+        fileName = ""
         ' Indents four spaces per nesting level, so an item at level 2 gets 8 spaces.
         Do While (i < level)
             outputWinPane.OutputString("    ")
             i = i + 1
         Loop
         ' FileNames is indexed from 1 and holds the item's full path.
-        temp = projectItem.FileNames(1)
+        fileName = projectItem.FileNames(1)
         If withFileTypes Then
-            outputWinPane.OutputString(temp & " [" & FileType(temp) & "]")
+            outputWinPane.OutputString(fileName & " [" & FileType(fileName) & "]")
         Else
-            outputWinPane.OutputString(temp)
+            outputWinPane.OutputString(fileName)
         End If
         outputWinPane.OutputString(vbCr & vbLf)
     End Sub
@@ -165,9 +165,9 @@ Public Module Steel
     Public Sub FindAndActivateFileInProject(ByVal filename As String)
         Dim proj As EnvDTE.Project
         Dim outputWinPane As Object
-        Dim c() As Object
-        c = DTE.ActiveSolutionProjects
-        If c.Length > 0 Then
+        Dim activeProjects() As Object
+        activeProjects = DTE.ActiveSolutionProjects
+        If activeProjects.Length > 0 Then
             proj = DTE.ActiveSolutionProjects(0)
             outputWinPane = GetOutputWindowPane("Find In Project")
             outputWinPane.Clear()
