@@ -271,11 +271,11 @@ Public Module RailsModule
         _ApplicationObjects.DTE.UndoContext.Open("PasteBlock")
         Try
             Dim selection As EnvDTE.TextSelection = _ApplicationObjects.DTE.ActiveDocument.Selection
-            ' Flag 1 collapses the selection to the end of the inserted text, so the paste and the
-            ' close tag follow the open tag in order.
-            selection.Insert(openTag, 1)
+            ' Collapsing the selection to the end of the inserted text keeps the paste and the
+            ' close tag after the open tag, in order.
+            selection.Insert(openTag, EnvDTE.vsInsertFlags.vsInsertFlagsCollapseToEnd)
             selection.Paste()
-            selection.Insert(closeTag, 1)
+            selection.Insert(closeTag, EnvDTE.vsInsertFlags.vsInsertFlagsCollapseToEnd)
         Finally
             _ApplicationObjects.DTE.UndoContext.Close()
         End Try

@@ -92,7 +92,7 @@ Public Module Steel
         Dim mac As EnvDTE.UIHierarchyItem
         Dim sub1 As EnvDTE.UIHierarchyItem
         Dim outputWinPane As EnvDTE.OutputWindowPane
-        win = DTE.Windows.Item("{07CD18B4-3BA1-11D2-890A-0060083196C6}")
+        win = DTE.Windows.Item(EnvDTE.Constants.vsWindowKindMacroExplorer)
         sol = win.Object
         proj = sol.GetItem("Macros\MyMacros")
         outputWinPane = GetOutputWindowPane("List Ruby In Steel Macros", True)
