@@ -218,7 +218,6 @@ Public Module RailsModule
         ' initialize the start and ending EditPoints for where we want to address our tag pairs
         Dim startLinePoint As EnvDTE.EditPoint = selection.TopPoint.CreateEditPoint
         Dim endLinePoint As EnvDTE.TextPoint = selection.BottomPoint.CreateEditPoint
-        Dim currentLine As Integer = startLinePoint.Line
         _ApplicationObjects.DTE.UndoContext.Open("SurroundBlock")
         Try
             ' If it's a fullLines-type tagging job, walk the endLinePoint out to the end of its line.

@@ -144,9 +144,8 @@ Public Module Steel
 
     Sub OutputProjectItem(ByVal projectItem As EnvDTE.ProjectItem, ByVal level As Integer, ByVal outputWinPane As Object, ByVal withFileTypes As Boolean)
         Dim i As Integer
-        Dim fileName As Object
+        Dim fileName As String
         i = 0
-        fileName = ""
         ' Indents four spaces per nesting level, so an item at level 2 gets 8 spaces.
         Do While (i < level)
             outputWinPane.OutputString("    ")
@@ -183,7 +182,7 @@ Public Module Steel
             If projectItem.FileNames(1).Trim.ToLower.EndsWith(filename.Trim.ToLower) Then
                 outputWinPane.OutputString(projectItem.FileNames(1) & " Found!!!" + vbCr + vbLf)
                 If Not projectItem.IsOpen(Constants.vsViewKindTextView) Then
-                    Dim doc As EnvDTE.Document = projectItem.Open(Constants.vsViewKindTextView).Document
+                    projectItem.Open(Constants.vsViewKindTextView)
                 End If
                 projectItem.Document.Activate()
             End If
