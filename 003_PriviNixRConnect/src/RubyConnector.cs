@@ -287,7 +287,7 @@ namespace PriviNix.RConnect
 	  status = RCSTATUS.WAITING;
 	  // Frames with STX and 0x05 like SendMessage, but the reply must be read separately with
 	  // ReadRaw and comes back unparsed.
-	  status = rubyStream.WriteToRuby('\u0002' + s + '\u0005');
+	  status = rubyStream.WriteToRuby(RC.STARTCHAR + s + RC.STOPCHAR);
 	  return status;
 	}
 	public RCSTATUS ReadRaw(out string output)
@@ -318,32 +318,32 @@ namespace PriviNix.RConnect
 	  TypeAndReply aTypeAndReply;
 	  string t = aRubyReply.Data;
 	  // These defaults are what callers get when no tag matches.
-	  aTypeAndReply.ReplyType = "reply_unknown:";
+	  aTypeAndReply.ReplyType = REPLY.UNKNOWN_REPLY;
 	  aTypeAndReply.Reply = "???";
 	  aTypeAndReply.Status = aRubyReply.Status;
 	  aTypeAndReply.ErrorMessage = aRubyReply.ErrorMessage;
 	  
 	  Match match;
 	  	  
-	  match = Regex.Match(t, "^\u0002reply_output:(.*)\u0005", RegexOptions.Singleline);
+	  match = Regex.Match(t, MATCHSTR.OUTPUT_MATCH, RegexOptions.Singleline);
 	  if (match.Success)
 	  {
-		aTypeAndReply.ReplyType = "reply_output:";
+		aTypeAndReply.ReplyType = REPLY.OUTPUT_REPLY;
 	  }
 	  if (! match.Success)
 	  {
-		match = Regex.Match(t, "^\u0002reply_input_received:(.*)\u0005", RegexOptions.Singleline);
+		match = Regex.Match(t, MATCHSTR.INPUT_RECEIVED_MATCH, RegexOptions.Singleline);
 		if (match.Success)
 		{		  
-		  aTypeAndReply.ReplyType = "reply_input_received:";
+		  aTypeAndReply.ReplyType = REPLY.INPUT_RECEIVED_REPLY;
 		}
 	  }
 	  if (! match.Success)
 	  {
-		match = Regex.Match(t, "^\u0002reply_error:(.*)\u0005", RegexOptions.Singleline);
+		match = Regex.Match(t, MATCHSTR.ERROR_MATCH, RegexOptions.Singleline);
 		if (match.Success)
 		{		  
-		  aTypeAndReply.ReplyType = "reply_error:";
+		  aTypeAndReply.ReplyType = REPLY.ERROR_REPLY;
 		  // Only an error reply overrides the Status and ErrorMessage copied from the raw reply.
 		  aTypeAndReply.Status = RCSTATUS.ERROR;
 		  aTypeAndReply.ErrorMessage = "Error: an error was returned from Ruby!";
@@ -351,10 +351,10 @@ namespace PriviNix.RConnect
 	  }
 	  if (! match.Success)
 	  {
-		match = Regex.Match(t, "^\u0002reply_unknown:(.*)\u0005", RegexOptions.Singleline);
+		match = Regex.Match(t, MATCHSTR.UNKNOWN_MATCH, RegexOptions.Singleline);
 		if (match.Success)
 		{		  
-		  aTypeAndReply.ReplyType = "reply_unknown:";
+		  aTypeAndReply.ReplyType = REPLY.UNKNOWN_REPLY;
 		}
 	  }
 	  	
@@ -372,7 +372,7 @@ namespace PriviNix.RConnect
 	
 	private  RubyReply SendMessage(string msg)
 	{
-	  Write('\u0002' + msg + '\u0005');	 // add Start Of Text (STX) and End Of Transmission (EOT)
+	  Write(RC.STARTCHAR + msg + RC.STOPCHAR);	 // add Start Of Text (STX) and End Of Transmission (EOT)
 	  RubyReply replyMessage = Read();	  
 	  return replyMessage;
 	}
@@ -384,17 +384,17 @@ namespace PriviNix.RConnect
 	
 	public TypeAndReply TRSendMsgInput(string msg)
 	{
-	  return TRSendMsg("msg_input:" + msg);
+	  return TRSendMsg(MSG.INPUT_MSG + msg);
 	}
 
 	public TypeAndReply TRSendMsgEval()
 	{
-	  return TRSendMsg("msg_eval:");
+	  return TRSendMsg(MSG.EVAL_MSG);
 	}
 	
 	public TypeAndReply TRSendMsgInputEval(string msg)
 	{
-	  return TRSendMsg("msg_inputeval:" + msg);
+	  return TRSendMsg(MSG.INPUTEVAL_MSG + msg);
 	}
 	
 	private void OnRubyTerminated(object sender, System.EventArgs e)
