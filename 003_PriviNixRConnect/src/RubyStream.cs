@@ -349,8 +349,8 @@ namespace PriviNix.RConnect
                         if (returnVal == 0)
                         {
                             int errnum = System.Runtime.InteropServices.Marshal.GetLastWin32Error();
-                            // 234 is ERROR_MORE_DATA; the bytes already read are kept.
-                            if (errnum != 234)  // ERROR_MORE_DATA is ignored
+                            // The bytes already read are kept.
+                            if (errnum != SteelConstants.E_ERROR_MORE_DATA)  // ERROR_MORE_DATA is ignored
                                 throw new SteelException("Read failed: error code {0}", errnum);
                         }
                         readBuff = Encoding.ASCII.GetString(byBuff, 0, bytesAvail);
@@ -362,9 +362,9 @@ namespace PriviNix.RConnect
                         // The terminator is only recognised as the last byte of a chunk. If the
                         // terminator arrives with further bytes after it in the same chunk, the
                         // loop keeps waiting.
-                        if (byBuff[bytesAvail - 1] == 0x05)
+                        if (byBuff[bytesAvail - 1] == RC.STOPCHAR)
                         {
-                            if (accumBuff[0] == 0x02)  // message must start with 0x02
+                            if (accumBuff[0] == RC.STARTCHAR)  // message must start with 0x02
                                 loop = false;
                         }
                     }
@@ -372,11 +372,11 @@ namespace PriviNix.RConnect
                     {
                         // Wait until data is available before trying to read, check for timeout period first
                         returnVal = WaitForSingleObject(processInformation.hProcess, 50);
-                        // 0x102 is WAIT_TIMEOUT, meaning the process is still running. Any other
+                        // WAIT_TIMEOUT means the process is still running. Any other
                         // result, including the process exiting, ends the read with ERROR. Each
                         // idle pass adds 50 ms, so a timeout of 1000 gives up after 20 empty
                         // polls.
-                        if (returnVal == 0x00000102)
+                        if (returnVal == SteelConstants.WAIT_TIMEOUT)
                         {
                             delayTime += 50;
                             if (delayTime >= timeout)
@@ -456,17 +456,17 @@ namespace PriviNix.RConnect
                 if (returnVal == 0)
                     throw new SteelException("CreatePipe {0} failed: {1}", "STDOUT", System.Runtime.InteropServices.Marshal.GetLastWin32Error());
 
-                // A mask and flags of 1 and 0 clear HANDLE_FLAG_INHERIT.
-                returnVal = SetHandleInformation(hChildStdoutRd, 1, 0);
+                // Flags of 0 under the HANDLE_FLAG_INHERIT mask clear it.
+                returnVal = SetHandleInformation(hChildStdoutRd, SteelConstants.HANDLE_FLAG_INHERIT, 0);
 
                 returnVal = CreatePipe(ref hChildStdinRd, ref hChildStdinWr, ref sa, 10240);   // 10K buffer
                 if (returnVal == 0)
                     throw new SteelException("CreatePipe {0} failed: {1}", "STDIN", System.Runtime.InteropServices.Marshal.GetLastWin32Error());
-                returnVal = SetHandleInformation(hChildStdinWr, 1, 0);
+                returnVal = SetHandleInformation(hChildStdinWr, SteelConstants.HANDLE_FLAG_INHERIT, 0);
 
                 startupInfo.cb = System.Runtime.InteropServices.Marshal.SizeOf(startupInfo);
-                startupInfo.dwFlags = 0x101;     // (STARTF_USESTDHANDLES | STARTF_USESHOWWINDOW)
-                startupInfo.wShowWindow = 0; // SW_HIDE
+                startupInfo.dwFlags = SteelConstants.STARTF_USESTDHANDLES | SteelConstants.STARTF_USESHOWWINDOW;
+                startupInfo.wShowWindow = SteelConstants.SW_HIDE;
                 startupInfo.hStdInput = hChildStdinRd;
                 startupInfo.hStdOutput = hChildStdoutWr;
                 startupInfo.hStdError = hChildStdoutWr;
@@ -531,11 +531,11 @@ namespace PriviNix.RConnect
                     if (bytesAvail > 0)
                     {
                         byBuff = new byte[bytesAvail];
-                        returnVal =  (ReadFile(hChildStdoutRd, byBuff, bytesAvail, ref bytesAvail, 0));
+                        returnVal = ReadFile(hChildStdoutRd, byBuff, bytesAvail, ref bytesAvail, 0);
                         if (returnVal == 0)
                         {
                             int errnum = System.Runtime.InteropServices.Marshal.GetLastWin32Error();
-                            if (errnum != 234)  // ERROR_MORE_DATA is ignored
+                            if (errnum != SteelConstants.E_ERROR_MORE_DATA)  // ERROR_MORE_DATA is ignored
                             throw new SteelException("Thread {0} failed; operation {1}; error code {2}",
                                                                  "T4", "Read", errnum);
                         }
@@ -545,7 +545,7 @@ namespace PriviNix.RConnect
                         start = 0;
                         for (j=0;j<bytesAvail;j++)
                         {
-                            if ( byBuff[j] == (Int32)'\x05')
+                            if ( byBuff[j] == RC.STOPCHAR)
                             {
                                 readBuff = Encoding.ASCII.GetString(byBuff, start, j+1-start);
                                 lock (queueLock)
@@ -567,10 +567,10 @@ namespace PriviNix.RConnect
                         continue;
                     }
 
-                    returnVal = WaitForSingleObject(processInformation.hProcess, (Int32)100);	// 100ms
+                    returnVal = WaitForSingleObject(processInformation.hProcess, 100);	// 100ms
                     // Anything other than WAIT_TIMEOUT means the process has ended or the wait
                     // failed, so the loop stops.
-                    if (returnVal != 0x00000102)
+                    if (returnVal != SteelConstants.WAIT_TIMEOUT)
                         break;
 
                     lock (queueLock)
