@@ -573,7 +573,7 @@ namespace SnipEdit
 			this.Close();
 		}
     
-		private void Form1_Load(object sender, EventArgs e)
+		private void MainForm_Load(object sender, EventArgs e)
 		{
 			try
 			{
@@ -609,7 +609,7 @@ namespace SnipEdit
 			}
 		}
     
-		private void Form1_FormClosed(object sender, FormClosedEventArgs e)
+		private void MainForm_FormClosed(object sender, FormClosedEventArgs e)
 		{
 			XmlDocument xDoc = new XmlDocument();
 			string appSettings = "";
@@ -626,7 +626,7 @@ namespace SnipEdit
 					+ EscapeXml(SnippetDirectory) + "' /><add key='showtooltips' value='"
 					+ ShowTooltips + "' />";
 				// Recent files are written top first as recentfile0, recentfile1 and so on.
-				// Form1_Load reads them back in reverse to restore this order.
+				// MainForm_Load reads them back in reverse to restore this order.
 				for (int i = 0; i < recentfileMenuItem.DropDownItems.Count; i++)
 				{
 					appSettings += "<add key='recentfile" + i + "' value='" +

@@ -154,7 +154,7 @@ namespace SnipEdit.Tests
             string saved = File.Exists(config) ? File.ReadAllText(config) : null;
             try
             {
-                Call(form, "Form1_FormClosed", null, null);
+                Call(form, "MainForm_FormClosed", null, null);
                 XmlDocument xml = new XmlDocument();
                 xml.Load(config);
                 Assert.Equal("/s/3.snippet", xml.SelectSingleNode("//add[@key='recentfile0']/@value").Value);
