@@ -74,8 +74,8 @@ this.VBKindCombo = new System.Windows.Forms.ComboBox();
 this.mainMenu = new System.Windows.Forms.MenuStrip();
 this.fileToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
 this.openMenuItem = new System.Windows.Forms.ToolStripMenuItem();
-this.saveMenuItem1 = new System.Windows.Forms.ToolStripMenuItem();
-this.saveAsMenuItem2 = new System.Windows.Forms.ToolStripMenuItem();
+this.saveMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+this.saveAsMenuItem = new System.Windows.Forms.ToolStripMenuItem();
 this.newMenuItem = new System.Windows.Forms.ToolStripMenuItem();
 this.toolStripSeparator1 = new System.Windows.Forms.ToolStripSeparator();
 this.recentfileMenuItem = new System.Windows.Forms.ToolStripMenuItem();
@@ -572,8 +572,8 @@ this.mainMenu.ItemClicked += new System.Windows.Forms.ToolStripItemClickedEventH
 // 
 this.fileToolStripMenuItem.DropDownItems.AddRange(new System.Windows.Forms.ToolStripItem[] {
             this.openMenuItem,
-            this.saveMenuItem1,
-            this.saveAsMenuItem2,
+            this.saveMenuItem,
+            this.saveAsMenuItem,
             this.newMenuItem,
             this.toolStripSeparator1,
             this.recentfileMenuItem,
@@ -590,19 +590,19 @@ this.openMenuItem.Size = new System.Drawing.Size(136, 22);
 this.openMenuItem.Text = "&Open";
 this.openMenuItem.Click += new System.EventHandler(this.OpenmenuItem_Click);
 // 
-// saveMenuItem1
+// saveMenuItem
 // 
-this.saveMenuItem1.Name = "saveMenuItem1";
-this.saveMenuItem1.Size = new System.Drawing.Size(136, 22);
-this.saveMenuItem1.Text = "&Save";
-this.saveMenuItem1.Click += new System.EventHandler(this.SavemenuItem_Click);
+this.saveMenuItem.Name = "saveMenuItem";
+this.saveMenuItem.Size = new System.Drawing.Size(136, 22);
+this.saveMenuItem.Text = "&Save";
+this.saveMenuItem.Click += new System.EventHandler(this.SavemenuItem_Click);
 // 
-// saveAsMenuItem2
+// saveAsMenuItem
 // 
-this.saveAsMenuItem2.Name = "saveAsMenuItem2";
-this.saveAsMenuItem2.Size = new System.Drawing.Size(136, 22);
-this.saveAsMenuItem2.Text = "Save &As";
-this.saveAsMenuItem2.Click += new System.EventHandler(this.saveAsMenuItem_Click);
+this.saveAsMenuItem.Name = "saveAsMenuItem";
+this.saveAsMenuItem.Size = new System.Drawing.Size(136, 22);
+this.saveAsMenuItem.Text = "Save &As";
+this.saveAsMenuItem.Click += new System.EventHandler(this.saveAsMenuItem_Click);
 // 
 // newMenuItem
 // 
@@ -761,7 +761,7 @@ this.PerformLayout();
 		private System.Windows.Forms.MenuStrip mainMenu;
 		private System.Windows.Forms.ToolStripMenuItem fileToolStripMenuItem;
 		private System.Windows.Forms.ToolStripMenuItem openMenuItem;
-		private System.Windows.Forms.ToolStripMenuItem saveMenuItem1;
+		private System.Windows.Forms.ToolStripMenuItem saveMenuItem;
 		private System.Windows.Forms.ToolStripMenuItem newMenuItem;
 		private System.Windows.Forms.ToolStripSeparator toolStripSeparator1;
 		private System.Windows.Forms.ToolStripMenuItem recentfileMenuItem;
@@ -780,6 +780,6 @@ this.PerformLayout();
 		private System.Windows.Forms.Button VBNamespacesBtn;
 		private System.Windows.Forms.ComboBox VBKindCombo;
 		private System.Windows.Forms.Label VBKindLbl;
-		private System.Windows.Forms.ToolStripMenuItem saveAsMenuItem2;
+		private System.Windows.Forms.ToolStripMenuItem saveAsMenuItem;
 	}
 }
