@@ -566,7 +566,7 @@ this.mainMenu.Name = "mainMenu";
 this.mainMenu.Size = new System.Drawing.Size(569, 24);
 this.mainMenu.TabIndex = 14;
 this.mainMenu.Text = "menuStrip1";
-this.mainMenu.ItemClicked += new System.Windows.Forms.ToolStripItemClickedEventHandler(this.menuStrip1_ItemClicked);
+this.mainMenu.ItemClicked += new System.Windows.Forms.ToolStripItemClickedEventHandler(this.mainMenu_ItemClicked);
 // 
 // fileToolStripMenuItem
 // 
@@ -588,14 +588,14 @@ this.fileToolStripMenuItem.Text = "&File";
 this.openMenuItem.Name = "openMenuItem";
 this.openMenuItem.Size = new System.Drawing.Size(136, 22);
 this.openMenuItem.Text = "&Open";
-this.openMenuItem.Click += new System.EventHandler(this.OpenmenuItem_Click);
+this.openMenuItem.Click += new System.EventHandler(this.openMenuItem_Click);
 // 
 // saveMenuItem
 // 
 this.saveMenuItem.Name = "saveMenuItem";
 this.saveMenuItem.Size = new System.Drawing.Size(136, 22);
 this.saveMenuItem.Text = "&Save";
-this.saveMenuItem.Click += new System.EventHandler(this.SavemenuItem_Click);
+this.saveMenuItem.Click += new System.EventHandler(this.saveMenuItem_Click);
 // 
 // saveAsMenuItem
 // 
@@ -609,7 +609,7 @@ this.saveAsMenuItem.Click += new System.EventHandler(this.saveAsMenuItem_Click);
 this.newMenuItem.Name = "newMenuItem";
 this.newMenuItem.Size = new System.Drawing.Size(136, 22);
 this.newMenuItem.Text = "&New";
-this.newMenuItem.Click += new System.EventHandler(this.NewmenuItem_Click);
+this.newMenuItem.Click += new System.EventHandler(this.newMenuItem_Click);
 // 
 // toolStripSeparator1
 // 
@@ -632,7 +632,7 @@ this.toolStripSeparator2.Size = new System.Drawing.Size(133, 6);
 this.exitMenuItem.Name = "exitMenuItem";
 this.exitMenuItem.Size = new System.Drawing.Size(136, 22);
 this.exitMenuItem.Text = "&Exit";
-this.exitMenuItem.Click += new System.EventHandler(this.ExitmenuItem_Click);
+this.exitMenuItem.Click += new System.EventHandler(this.exitMenuItem_Click);
 // 
 // toolsToolStripMenuItem
 // 
@@ -680,7 +680,7 @@ this.VBKindLbl.Name = "VBKindLbl";
 this.VBKindLbl.Size = new System.Drawing.Size(48, 13);
 this.VBKindLbl.TabIndex = 17;
 this.VBKindLbl.Text = "VB Kind:";
-this.VBKindLbl.Click += new System.EventHandler(this.label1_Click);
+this.VBKindLbl.Click += new System.EventHandler(this.VBKindLbl_Click);
 // 
 // MainForm
 // 

@@ -495,7 +495,7 @@ namespace SnipEdit
 			}
 		}
     
-		private void OpenmenuItem_Click(object sender, EventArgs e)
+		private void openMenuItem_Click(object sender, EventArgs e)
 		{
 			openFileDialog.DefaultExt = "snippet";
 			openFileDialog.Filter = "Snippet Files (*.snippet)|*.snippet|All files (*.*)|*.*";
@@ -528,7 +528,7 @@ namespace SnipEdit
 			}
 		}
     
-		private void SavemenuItem_Click(object sender, EventArgs e)
+		private void saveMenuItem_Click(object sender, EventArgs e)
 		{
 			string saveFileName = "";
 			bool saveResult = false;
@@ -557,7 +557,7 @@ namespace SnipEdit
 			ShowSaveFileDlg(Path.GetFileName(CurrentFileName));
 		}
     
-		private void NewmenuItem_Click(object sender, EventArgs e)
+		private void newMenuItem_Click(object sender, EventArgs e)
 		{
 			if (NeedToSave() && !SaveSnippet(CurrentFileName)) return;
 			ClearCtrls(this);
@@ -568,7 +568,7 @@ namespace SnipEdit
 			UnsavedChanges = false;
 		}
     
-		private void ExitmenuItem_Click(object sender, EventArgs e)
+		private void exitMenuItem_Click(object sender, EventArgs e)
 		{
 			this.Close();
 		}
@@ -838,7 +838,7 @@ namespace SnipEdit
 			ActiveControl = codeEditor;
 		}
     
-		private void menuStrip1_ItemClicked(object sender, ToolStripItemClickedEventArgs e)
+		private void mainMenu_ItemClicked(object sender, ToolStripItemClickedEventArgs e)
 		{
 			// No menustrip clicks to handle yet
 		}
@@ -881,7 +881,7 @@ namespace SnipEdit
 			}
 		}
     
-		private void label1_Click(object sender, EventArgs e)
+		private void VBKindLbl_Click(object sender, EventArgs e)
 		{
 
 		}

@@ -113,7 +113,7 @@ namespace SnipEdit.Tests
             Assert.Contains("Kind=\"method body\"", xml);
 
             // File > New drops the namespaces: the next snippet saves no Imports.
-            Call(form, "NewmenuItem_Click", null, EventArgs.Empty);
+            Call(form, "newMenuItem_Click", null, EventArgs.Empty);
             Assert.True((bool)Call(form, "SaveSnippet", Path.Combine(folder, "new.snippet")));
             Assert.DoesNotContain("<Imports>", File.ReadAllText(Path.Combine(folder, "new.snippet")));
 
@@ -198,14 +198,14 @@ namespace SnipEdit.Tests
             Assert.Single(Get<ToolStripMenuItem>(form, "recentfileMenuItem").DropDownItems.Cast<ToolStripItem>(), i => i.Text == file);
 
             // A new snippet has no file name, so saving it fails: neither Open nor New may drop it.
-            Call(form, "NewmenuItem_Click", null, EventArgs.Empty);
+            Call(form, "newMenuItem_Click", null, EventArgs.Empty);
             Get<TextBox>(form, "titleTB").Text = "draft";
             box = TestHost.AnswerNextDialog("Yes", "OK");
             Call(form, "LoadSnippet", file);
             Assert.Equal(": You must enter a file name!", box[1]);
             Assert.Equal("draft", Get<TextBox>(form, "titleTB").Text);
             box = TestHost.AnswerNextDialog("Yes", "OK");
-            Call(form, "NewmenuItem_Click", null, EventArgs.Empty);
+            Call(form, "newMenuItem_Click", null, EventArgs.Empty);
             Assert.Equal(": You must enter a file name!", box[1]);
             Assert.Equal("draft", Get<TextBox>(form, "titleTB").Text);
         }
