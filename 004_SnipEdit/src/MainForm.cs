@@ -233,7 +233,6 @@ namespace SnipEdit
 				string Language = languageCombo.Text;
 				string Kind = GetKind();
 				string Code = codeEditor.Text;
-				string xmlFilename = filename;
 
 				try
 				{
@@ -246,7 +245,7 @@ namespace SnipEdit
 						+ "</Header><Snippet>" + SnippetNamespaces + SnippetDeclarations + "<Code Language=\"" + Language + "\"" + Kind +
 						"><![CDATA[" + Code + "]]></Code></Snippet></CodeSnippet></CodeSnippets>");
 
-					xDoc.Save(xmlFilename);
+					xDoc.Save(filename);
 					// This setter changes the label before CurrentFileName holds the new name. The
 					// label is set again below so that it shows the saved file.
 					UnsavedChanges = false;
@@ -383,13 +382,13 @@ namespace SnipEdit
 					section = "Code Attributes";
 					XmlAttribute attrLanguage = (XmlAttribute)codeAttrs.GetNamedItem("Language");
 					section = "Code Language";
-					Language = attrLanguage.Value.ToString();
+					Language = attrLanguage.Value;
 					// N.B. 'Kind' attribute is only present for VB.Net snippets!
 					XmlAttribute attrKind = (XmlAttribute)codeAttrs.GetNamedItem("Kind");
 					section = "Kind";
 					if (attrKind != null)
 					{
-						Kind = attrKind.Value.ToString();
+						Kind = attrKind.Value;
 					}
 
 					section = "Code (the snippet code)";
