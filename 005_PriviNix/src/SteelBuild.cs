@@ -134,7 +134,7 @@ namespace PriviNix
 
         if (rubyInterpreter == null)
         {
-          rubyInterpreter = Steel.GetSteelRegistryKey("RubyInterpreter");
+          rubyInterpreter = Steel.GetSteelRegistryKey(SteelStrings.RubyInterpreter);
         }
 
         // Setup the environment
@@ -198,7 +198,7 @@ namespace PriviNix
         }
         else
         {
-          timeoutValue = 60;
+          timeoutValue = SteelProjectFileConstants.RubyTimeoutDefault;
         }
 
         process.Start();
@@ -334,7 +334,7 @@ namespace PriviNix
         {
           // With no processor given, erb.bat is looked for next to the registered Ruby
           // interpreter.
-          erbProcessor = Path.GetDirectoryName(Steel.GetSteelRegistryKey("RubyInterpreter")) + "\\erb.bat";
+          erbProcessor = Path.GetDirectoryName(Steel.GetSteelRegistryKey(SteelStrings.RubyInterpreter)) + "\\erb.bat";
         }
 
         // Setup the environment
@@ -372,7 +372,7 @@ namespace PriviNix
         }
         else
         {
-          timeoutValue = 60;
+          timeoutValue = SteelProjectFileConstants.ErbTimeoutDefault;
         }
 
         process.Start();
@@ -424,7 +424,7 @@ namespace PriviNix
 
           process.StartInfo.FileName = strComspec;
           procArgs.Append("/S /C \"\"");
-          procArgs.Append(Steel.GetSteelRegistryKey("Base"));
+          procArgs.Append(Steel.GetSteelRegistryKey(SteelStrings.Base));
           procArgs.Append("\\Package\\tidy.exe");
           // With -e the checker reports only errors and warnings, and -q hides its summary.
           procArgs.Append("\" -e -q \"");
@@ -631,7 +631,7 @@ namespace PriviNix
 
         if (rubyInterpreter == null)
         {
-          rubyInterpreter = Steel.GetSteelRegistryKey("RubyInterpreter");
+          rubyInterpreter = Steel.GetSteelRegistryKey(SteelStrings.RubyInterpreter);
         }
 
         // Setup the environment
@@ -661,7 +661,7 @@ namespace PriviNix
         }
         else
         {
-          timeoutValue = 60;
+          timeoutValue = SteelProjectFileConstants.RubyTimeoutDefault;
         }
 
         process.StartInfo.Arguments = procArgs.ToString();

@@ -85,8 +85,7 @@ namespace PriviNix
 		public const int MaximumBackup = 20;
 																								
         /// <summary>
-        /// This is in milliseconds, while RubyTimeoutDefault is a plain 60 whose unit the code does
-        /// not state.
+        /// This is in milliseconds, while RubyTimeoutDefault is in seconds.
         /// </summary>
         public const int ExpressionEvaluationTime = 10000;              //  10 seconds
         
