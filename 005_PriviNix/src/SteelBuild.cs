@@ -827,26 +827,26 @@ namespace PriviNix
         Int32.TryParse(lineToken, out line);
 
         // If there are more tokens than this then this may have been a warning
-        TaskErrorCategory e;
-        String temp = m_errorTokens.Pop();
+        TaskErrorCategory category;
+        String messageToken = m_errorTokens.Pop();
         // Only the exact token "warning" gives a warning category.
-        if (temp == "warning")
-          e = TaskErrorCategory.Warning;
+        if (messageToken == "warning")
+          category = TaskErrorCategory.Warning;
         else
-          e = TaskErrorCategory.Error;
+          category = TaskErrorCategory.Error;
 
         //
         // Assume the rest of the line is error string
         // If the file exists AND we got a line number
         // then push an error onto the stack
         //
-        if (File.Exists(fullName) && line > 0 && temp != "")
+        if (File.Exists(fullName) && line > 0 && messageToken != "")
         {
           errorTask = new ErrorTask();
           errorTask.Document = fullName;
           // ErrorTask lines are zero-based. ParseRubyErrors adds the 1 back before logging.
           errorTask.Line = line - 1;
-          errorText = temp;
+          errorText = messageToken;
           // Check this is more tokens remaining.
           if (!BuildErrorTask())
           {
@@ -857,7 +857,7 @@ namespace PriviNix
           }
           errorTask.Text = errorText;
           errorTask.Column = 0;
-          errorTask.ErrorCategory = e;
+          errorTask.ErrorCategory = category;
           errorTask.Priority = TaskPriority.Normal;
           errorTask.Category = TaskCategory.BuildCompile;
           m_errorTasks.Push(errorTask);
@@ -869,7 +869,7 @@ namespace PriviNix
           // Tokens go back as they were read, in reverse order, so that an outer call, or a later
           // call, sees them in their original order. The joined drive path goes back as a single
           // token.
-          m_errorTokens.Push(temp);
+          m_errorTokens.Push(messageToken);
           m_errorTokens.Push(lineToken);
           m_errorTokens.Push(token);
         }
