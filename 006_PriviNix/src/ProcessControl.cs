@@ -55,7 +55,7 @@ namespace PriviNix
 				processList = new List<PDB>();
 				killList = new List<int>();
 
-				Process p = Process.GetCurrentProcess();
+				Process current = Process.GetCurrentProcess();
             	PROCESSENTRY32 pe32 = new PROCESSENTRY32();
             	pe32.dwSize = Marshal.SizeOf(typeof(PROCESSENTRY32));
 
@@ -93,21 +93,21 @@ namespace PriviNix
 					BuildKillList(killID);
 				
 					// Kill the parent first, then its descendants in the order they were found
-					foreach (int iid in killList)
+					foreach (int id in killList)
 					{
-						Process px;
+						Process killProc;
 						try
 						{					
-							px = Process.GetProcessById(iid);
+							killProc = Process.GetProcessById(id);
 							bool kill = false;
 
-		    				if ( p.Id != px.Id )
+		    				if ( current.Id != killProc.Id )
     						{
-								if(px.Id != 0)
+								if(killProc.Id != 0)
 								{
-									if (px.ProcessName != "ruby" && px.ProcessName != "cmd" && px.ProcessName != "java")
+									if (killProc.ProcessName != "ruby" && killProc.ProcessName != "cmd" && killProc.ProcessName != "java")
 									{
-										if(MessageBox.Show("About to kill " + px.ProcessName, "Steel", MessageBoxButtons.OKCancel) == DialogResult.OK)
+										if(MessageBox.Show("About to kill " + killProc.ProcessName, "Steel", MessageBoxButtons.OKCancel) == DialogResult.OK)
 										{
 							    			kill = true;
 										}
@@ -118,8 +118,8 @@ namespace PriviNix
 	    					}
 							if(kill)
 							{
-								px.Kill();
-								px.Dispose();
+								killProc.Kill();
+								killProc.Dispose();
 							}
 						}
 						catch (Exception) {}
