@@ -34,7 +34,7 @@ Public Class MacroTests
     Private Shared ReadOnly Today As String = DateTime.Now.ToLongDateString()
 
     <Fact>
-    Public Sub M1_RubyCommentBlockAboveTheCaretLine()
+    Public Sub RubyCommentBlockAboveTheCaretLine()
         Dim doc = Open("a.rb", "x = 1" & vbLf & "def go" & vbLf & "end", "2:4")
         RubyModule.AddRubyComment()
         Assert.Equal("x = 1\n# " & Today & "\n# Author: \n# Comments: \ndef go\nend", doc.Text.Replace(vbLf, "\n"))
@@ -44,7 +44,7 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub M2_RubyFileHeader()
+    Public Sub RubyFileHeader()
         dte.OpenProject(folder)
         Dim doc = Open("app.rb", "puts 1")
         RubyModule.AddRubyDocumentComment()
@@ -54,14 +54,14 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub M3_ListAllMethods()
+    Public Sub ListAllMethods()
         Open("a.rb", "class A" & vbLf & "  def show(id)" & vbLf & "  end" & vbLf & "  Def no" & vbLf & vbTab & "def	tab" & vbLf & "end")
         RubyModule.ListAllMethods()
         Assert.Equal("show" & vbNewLine & "tab" & vbNewLine, CType(dte.OutputWindow.Panes.Item("Methods"), OutputWindowPaneStub).Text)
     End Sub
 
     <Fact>
-    Public Sub M4_MoveToMethodPutsTheCaretOnItsDefLine()
+    Public Sub MoveToMethodPutsTheCaretOnItsDefLine()
         Open("a.rb", "class A" & vbLf & "  def one" & vbLf & "  end" & vbLf & "  def two" & vbLf & "  end" & vbLf & "end", "6:1")
         RubyModule.MoveToMethod("two")
         Assert.Equal("4:1", Caret())
@@ -77,7 +77,7 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub M5_ControllerMethodToItsViewAndBack()
+    Public Sub ControllerMethodToItsViewAndBack()
         RailsProject()
         dte.ActiveDocument.Selection.MoveToLineAndOffset(4, 3)
         RailsModule.ActivateMatchingView()
@@ -107,14 +107,14 @@ Public Class MacroTests
     <InlineData("SurroundWithScriptTags", "<script type=""text/javascript"">ab</script>c")>
     <InlineData("SurroundWithRailsTags", "<% abc %>")>
     <InlineData("SurroundWithRailsEqualTags", "<%= abc %>")>
-    Public Sub M6_SurroundTheSelection(ByVal macro As String, ByVal expected As String)
+    Public Sub SurroundTheSelection(ByVal macro As String, ByVal expected As String)
         Dim doc = Open("v.rhtml", "abc", "1:1-1:3")
         GetType(RailsModule).GetMethod(macro).Invoke(Nothing, Nothing)
         Assert.Equal(expected, doc.Text)
     End Sub
 
     <Fact>
-    Public Sub M6_OtherDocumentTypesAreLeftAlone()
+    Public Sub OtherDocumentTypesAreLeftAlone()
         Dim doc = Open("v.html", "abc", "1:1-1:3")
         RailsModule.SurroundWithPTags()
         RailsModule.PasteAndSurroundWithRailsTags()
@@ -125,7 +125,7 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub M7_SurroundEachSelectedLineButBlankOnes()
+    Public Sub SurroundEachSelectedLineButBlankOnes()
         Dim doc = Open("v.rhtml", "a" & vbLf & "  " & vbLf & "b" & vbLf & "c", "1:1-3:2")
         RailsModule.SurroundEachLineWithRailsTags()
         Assert.Equal("<% a %>\n  \n<% b %>\nc", doc.Text.Replace(vbLf, "\n"))
@@ -135,7 +135,7 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub M8_RemoveTagsOnlyWhenTheSelectionIsFramedByThem()
+    Public Sub RemoveTagsOnlyWhenTheSelectionIsFramedByThem()
         Dim doc = Open("v.rhtml", "<% x %>", "1:1-1:8")
         RailsModule.RemoveRailsTags()
         Assert.Equal(" x ", doc.Text)
@@ -145,14 +145,14 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub M8_RemoveTagsFromEachLineThatEndsWithTheCloseTag()
+    Public Sub RemoveTagsFromEachLineThatEndsWithTheCloseTag()
         Dim doc = Open("v.rhtml", "  <% a %>" & vbLf & "<p><%= b %></p>" & vbLf & "%> <%" & vbLf & "<%= c %>  ", "1:1-4:1")
         RailsModule.RemoveRailsTagsFromEachLine()
         Assert.Equal("   a \n<p><%= b %></p>\n%> <%\n= c   ", doc.Text.Replace(vbLf, "\n"))
     End Sub
 
     <Fact>
-    Public Sub M9_PasteAndSurroundOrEnclose()
+    Public Sub PasteAndSurroundOrEnclose()
         dte.ClipboardText = "v"
         Dim doc = Open("v.rhtml", "[]", "1:2")
         RailsModule.PasteAndSurroundWithRailsTags()
@@ -167,7 +167,7 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub M10_HtmlCommentBlockAndFileHeader()
+    Public Sub HtmlCommentBlockAndFileHeader()
         Dim doc = Open("v.html", "<p>x</p>", "1:1")
         RailsModule.AddHTMLComment()
         Assert.Equal("<!--\n" & Today & "\n\nAuthor: \n\nComments: \n --> \n<p>x</p>", doc.Text.Replace(vbLf, "\n"))
@@ -180,7 +180,7 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub M11_LineHelpers()
+    Public Sub LineHelpers()
         Dim doc = Open("a.rb", "one" & vbLf & "two", "2:2")
         Steel.NewLineAboveSelection()
         Assert.Equal("one\n\ntwo", doc.Text.Replace(vbLf, "\n"))
@@ -192,7 +192,7 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub M12_ListMacrosOfThisMacroProject()
+    Public Sub ListMacrosOfThisMacroProject()
         dte.LoadMacroProject("MyMacros", GetType(_ApplicationObjects).Assembly)
         Open("a.rb", "")
         Steel.ListMacros()
@@ -203,7 +203,7 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub M13_ListTheProjectWithAndWithoutFileTypes()
+    Public Sub ListTheProjectWithAndWithoutFileTypes()
         RailsProject()
         Steel.ListProjectWithFilesTypes()
         Dim root As String = folder.Replace("/", "\")
